@@ -78,23 +78,23 @@ Public Class Form1
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Check and Set Profile
         Dim regkey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\SetVolume", True)
-        ' Any Next value other than 1 or 2 changes nothing and schedules no further run.
-        If regkey.GetValue("Next") = 1 Then
+        ' Any 下一个 value other than 1 or 2 changes nothing and schedules no further run.
+        If regkey.GetValue("下一个 ") = 1 Then
             vol("profile1volume")
             ' The other profile's time is read before it is overwritten with the date just
             ' scheduled, so it always holds the next planned run.
             profile(regkey.GetValue("profile2time"))
             regkey.SetValue("profile2time", DateTimePicker1.Value.ToString)
-            regkey.SetValue("Next", 2)
-        ElseIf regkey.GetValue("Next") = 2 Then
+            regkey.SetValue("下一个 ", 2)
+        ElseIf regkey.GetValue("下一个 ") = 2 Then
             vol("profile2volume")
             profile(regkey.GetValue("profile1time"))
             regkey.SetValue("profile1time", DateTimePicker1.Value.ToString)
-            regkey.SetValue("Next", 1)
+            regkey.SetValue("下一个 ", 1)
         End If
         regkey.Close()
         ' Exiting inside Load keeps the form from ever being shown.
-        Application.Exit()
+        Environment.Exit(0)
     End Sub
 
     Private Sub profile(ByVal n As String)
@@ -125,17 +125,17 @@ Public Class Form1
     Private Sub vol(ByVal n As String)
         Dim regkey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\SetVolume", True)
         ' Names that match none of these leave the volume unchanged.
-        If regkey.GetValue(n) = "Off" Then
+        If regkey.GetValue(n) = "关闭 " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.OFF)
-        ElseIf regkey.GetValue(n) = "Low" Then
+        ElseIf regkey.GetValue(n) = "低  " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.LOW)
-        ElseIf regkey.GetValue(n) = "Normal" Then
+        ElseIf regkey.GetValue(n) = "正常    " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.NORMAL)
-        ElseIf regkey.GetValue(n) = "Medium" Then
+        ElseIf regkey.GetValue(n) = "中等    " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.MEDIUM)
-        ElseIf regkey.GetValue(n) = "High" Then
+        ElseIf regkey.GetValue(n) = "高   " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.HIGH)
-        ElseIf regkey.GetValue(n) = "Very High" Then
+        ElseIf regkey.GetValue(n) = "最高       " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.VERY_HIGH)
         End If
     End Sub

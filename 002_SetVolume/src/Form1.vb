@@ -59,6 +59,10 @@ Public Class Form1
     <DllImport("coredll")> _
     Protected Shared Function CeRunAppAtTime(ByVal pwszAppName As String, ByRef lpTime As SystemTime) As Boolean
     End Function
+    ' A NULL time clears the pending run.
+    <DllImport("coredll")> _
+    Protected Shared Function CeRunAppAtTime(ByVal pwszAppName As String, ByVal lpTime As IntPtr) As Boolean
+    End Function
 #Region "menu"
     
     Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
@@ -76,22 +80,22 @@ Public Class Form1
         DateTimePicker2.CustomFormat = "HH:mm tt"
         DateTimePicker2.ShowUpDown = True
 
-        ' The key must already exist; it is opened writable but only read here.
-        Dim myregistry As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\SetVolume", True)
+        ' Opened writable, or created on a first start, so that the handlers below find it.
+        Dim myregistry As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\SetVolume")
         Dim bla As Exception
         ComboBox1.SelectedItem = myregistry.GetValue("profile1volume")
         Try
             ' Midnight today plus the stored time of day, so the picker holds today's date with
             ' the saved time. If the stored value is missing or cannot be converted, the catch
             ' supplies a default.
-            DateTimePicker1.Value = Now.Subtract(Now.TimeOfDay).Add(Convert.ToDateTime(myregistry.GetValue("profile1time")).TimeOfDay)
+            DateTimePicker1.Value = Today.Add(DateTime.Parse(myregistry.GetValue("profile1time")).TimeOfDay)
         Catch bla
             DateTimePicker1.Value = Now
         End Try
         ComboBox2.SelectedItem = myregistry.GetValue("profile2volume")
         Dim bloe As Exception
         Try
-            DateTimePicker2.Value = Now.Subtract(Now.TimeOfDay).Add(Convert.ToDateTime(myregistry.GetValue("profile2time")).TimeOfDay)
+            DateTimePicker2.Value = Today.Add(DateTime.Parse(myregistry.GetValue("profile2time")).TimeOfDay)
         Catch bloe
             ' Defaults 30 minutes after profile 1's default, so the two times differ.
             DateTimePicker2.Value = Now.AddMinutes(30)
@@ -100,7 +104,7 @@ Public Class Form1
         ' reads the combo boxes and pickers loaded above. This reschedules the next switch on
         ' every start while auto-switch is on.
         If myregistry.GetValue("激活    ") = 1 Then
-            CheckBox1.Checked = True
+            CheckBox1.CheckState = CheckState.Checked
         Else : CheckBox1.Checked = False
         End If
         myregistry.Close()
@@ -166,7 +170,7 @@ Public Class Form1
             myregistry.SetValue("激活    ", 0)
             ' if autoswitch is deactivated, set the registry entry and delete the CeRunAppAtTime queue
             Dim myappName = "\Program Files\SetVolume\ChangeVolume.exe"
-            CeRunAppAtTime(myappName, Nothing)
+            CeRunAppAtTime(myappName, IntPtr.Zero)
         End If
         myregistry.Close()
     End Sub
