@@ -1,6 +1,6 @@
 ''' <summary>ChangeVolume started as the phone starts it, in a process of its own.</summary>
 Public Class ChangeVolumeTests
-    Private ReadOnly Minute As DateTime = Now.Date.AddHours(Now.Hour).AddMinutes(Now.Minute)
+    Private ReadOnly Minute As DateTime = ThisMinute()
 
     Private Shared Function Run() As Integer
         Dim start As New ProcessStartInfo("mono", """" & GetType(ChangeVolume.Form1).Assembly.Location & """") With {.UseShellExecute = False}

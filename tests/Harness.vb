@@ -72,6 +72,12 @@ Public Module Harness
         Return If(at > Now, at, at.AddDays(1))
     End Function
 
+    ''' <summary>The current minute, from one read of the clock.</summary>
+    Public Function ThisMinute() As DateTime
+        Dim clock = Now
+        Return clock.AddTicks(-(clock.Ticks Mod TimeSpan.TicksPerMinute))
+    End Function
+
     Public Function Logged(at As DateTime) As String
         Return App & at.ToString("yyyy-MM-dd HH:mm:ss")
     End Function

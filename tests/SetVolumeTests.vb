@@ -1,7 +1,7 @@
 ''' <summary>SetVolume's window, driven as a user drives it.</summary>
 Public Class SetVolumeTests
     Private Const Warning As String = "请选择一个不同的时间"
-    Private ReadOnly Minute As DateTime = Now.Date.AddHours(Now.Hour).AddMinutes(Now.Minute)
+    Private ReadOnly Minute As DateTime = ThisMinute()
 
     ''' <summary>Opens the window, answering what its start shows.</summary>
     Private Shared Function Open(Optional shown As List(Of String) = Nothing) As Form
