@@ -73,16 +73,17 @@ Public Class SetVolumeTests
     End Sub
 
     <Fact>
-    Public Sub EqualTimesAreRefusedAndNotSaved()
+    Public Sub EqualTimesAreRefusedAndMovedAnHourOn()
         Reset()
         Using window = Open()
             Choose(window, "关闭 ", "高   ")
             Activate(window, CheckState.Checked)
             Dim saved = Stored("profile2time")
             ClearLog()
-            Dim warned = Answering(Sub() Child(window, "DateTimePicker2").Value = Child(window, "DateTimePicker1").Value)
+            Dim time1 As DateTime = Child(window, "DateTimePicker1").Value
+            Dim warned = Answering(Sub() Child(window, "DateTimePicker2").Value = time1)
             Assert.StartsWith(Warning, Assert.Single(warned))
-            Assert.StartsWith(Warning, Assert.Single(Save(window)))
+            Assert.Equal(time1.AddHours(1), Child(window, "DateTimePicker2").Value)
             Assert.Equal(saved, Stored("profile2time"))
             Assert.Empty(LogLines())
         End Using
@@ -123,6 +124,19 @@ Public Class SetVolumeTests
             Activate(window, CheckState.Unchecked)
             Assert.Equal(0, Stored("激活    "))
             Assert.Equal({App & "cleared"}, LogLines())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ActivatingWithNoVolumeChosenSavesEmptyVolumesAndStartsAgain()
+        Reset()
+        Using window = Open()
+            Assert.Single(Activate(window, CheckState.Checked))
+        End Using
+        Assert.Equal("", Stored("profile1volume"))
+        Assert.Equal("", Stored("profile2volume"))
+        Using window = Open()
+            Assert.True(Child(window, "CheckBox1").Checked)
         End Using
     End Sub
 

@@ -135,7 +135,7 @@ Public Class Form1
         Dim date2 As DateTime
         date2 = DateTimePicker2.Value
         If date2.TimeOfDay = DateTimePicker1.Value.TimeOfDay Then
-            DateTimePicker2.Value.AddHours(1)
+            DateTimePicker2.Value = DateTimePicker2.Value.AddHours(1)
             MsgBox("请选择一个不同的时间                    " & vbCrLf & "两个配置文件中不能是相同的                   ")
         End If
     End Sub
@@ -149,7 +149,7 @@ Public Class Form1
         Dim date2 As DateTime
         date2 = DateTimePicker2.Value
         If date2.TimeOfDay = DateTimePicker1.Value.TimeOfDay Then
-            DateTimePicker2.Value.AddHours(1)
+            DateTimePicker2.Value = DateTimePicker2.Value.AddHours(1)
             MsgBox("请选择一个不同的时间                    " & vbCrLf & "两个配置文件中不能是相同的                   ")
         Else
             If CheckBox1.Checked = True Then
@@ -179,8 +179,8 @@ Public Class Form1
     ''' Schedules the companion program for whichever profile time comes next after now, records
     ''' which profile that is (1 or 2) in the registry, and saves both profiles. Only the time of
     ''' day of each picker is compared; their date parts are ignored. The Software\SetVolume key
-    ''' must already exist, and both combo boxes must have a selection, or the saves at the end
-    ''' fail.
+    ''' must already exist. A combo box with no selection is saved as an empty string, for which
+    ''' ChangeVolume leaves the volume unchanged.
     ''' </summary>
     Private Sub checktime()
         Dim myregistry As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\SetVolume", True)
@@ -240,9 +240,9 @@ Public Class Form1
                 MsgBox("现在时间是:      " & vbCrLf & Now.ToShortTimeString & vbCrLf & "设置下一个配置至: 明天                " & vbCrLf & DateTime.Now.AddDays(1).Add(seconds).ToString)
             End If
         End If
-        myregistry.SetValue("profile1volume", ComboBox1.SelectedItem.ToString)
+        myregistry.SetValue("profile1volume", Convert.ToString(ComboBox1.SelectedItem))
         myregistry.SetValue("profile1time", DateTimePicker1.Value.ToString)
-        myregistry.SetValue("profile2volume", ComboBox2.SelectedItem.ToString)
+        myregistry.SetValue("profile2volume", Convert.ToString(ComboBox2.SelectedItem))
         myregistry.SetValue("profile2time", DateTimePicker2.Value.ToString)
         myregistry.Close()
     End Sub
@@ -251,7 +251,7 @@ Public Class Form1
         Dim date1 As DateTime
         date1 = DateTimePicker1.Value
         If date1.TimeOfDay = DateTimePicker2.Value.TimeOfDay Then
-            DateTimePicker1.Value.AddHours(1)
+            DateTimePicker1.Value = DateTimePicker1.Value.AddHours(1)
             MsgBox("请选择一个不同的时间                    " & vbCrLf & "两个配置文件中不能是相同的                   ")
         End If
     End Sub
