@@ -82,21 +82,19 @@ Public Class Form1
 
         ' Opened writable, or created on a first start, so that the handlers below find it.
         Dim myregistry As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\SetVolume")
-        Dim bla As Exception
         ComboBox1.SelectedItem = myregistry.GetValue("profile1volume")
         Try
             ' Midnight today plus the stored time of day, so the picker holds today's date with
             ' the saved time. If the stored value is missing or cannot be converted, the catch
             ' supplies a default.
             DateTimePicker1.Value = Today.Add(DateTime.Parse(myregistry.GetValue("profile1time")).TimeOfDay)
-        Catch bla
+        Catch
             DateTimePicker1.Value = Now
         End Try
         ComboBox2.SelectedItem = myregistry.GetValue("profile2volume")
-        Dim bloe As Exception
         Try
             DateTimePicker2.Value = Today.Add(DateTime.Parse(myregistry.GetValue("profile2time")).TimeOfDay)
-        Catch bloe
+        Catch
             ' Defaults 30 minutes after profile 1's default, so the two times differ.
             DateTimePicker2.Value = Now.AddMinutes(30)
         End Try
