@@ -130,9 +130,7 @@ Public Class Form1
         End If 'Selected index of named pulldown menu
     End Sub
     Private Sub DateTimePicker2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker2.ValueChanged
-        Dim date2 As DateTime
-        date2 = DateTimePicker2.Value
-        If date2.TimeOfDay = DateTimePicker1.Value.TimeOfDay Then
+        If DateTimePicker2.Value.TimeOfDay = DateTimePicker1.Value.TimeOfDay Then
             DateTimePicker2.Value = DateTimePicker2.Value.AddHours(1)
             MsgBox("请选择一个不同的时间                    " & vbCrLf & "两个配置文件中不能是相同的                   ")
         End If
@@ -144,9 +142,7 @@ Public Class Form1
     ''' auto-switch is unchecked.
     ''' </summary>
     Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
-        Dim date2 As DateTime
-        date2 = DateTimePicker2.Value
-        If date2.TimeOfDay = DateTimePicker1.Value.TimeOfDay Then
+        If DateTimePicker2.Value.TimeOfDay = DateTimePicker1.Value.TimeOfDay Then
             DateTimePicker2.Value = DateTimePicker2.Value.AddHours(1)
             MsgBox("请选择一个不同的时间                    " & vbCrLf & "两个配置文件中不能是相同的                   ")
         Else
@@ -246,9 +242,7 @@ Public Class Form1
     End Sub
 
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged
-        Dim date1 As DateTime
-        date1 = DateTimePicker1.Value
-        If date1.TimeOfDay = DateTimePicker2.Value.TimeOfDay Then
+        If DateTimePicker1.Value.TimeOfDay = DateTimePicker2.Value.TimeOfDay Then
             DateTimePicker1.Value = DateTimePicker1.Value.AddHours(1)
             MsgBox("请选择一个不同的时间                    " & vbCrLf & "两个配置文件中不能是相同的                   ")
         End If
