@@ -97,10 +97,10 @@ Public Class Form1
         Environment.Exit(0)
     End Sub
 
-    Private Sub profile(ByVal n As String)
+    Private Sub profile(ByVal storedTime As String)
 
         'Converter for next string
-        DateTimePicker1.Value = CDate(n)
+        DateTimePicker1.Value = CDate(storedTime)
 
         Dim span As TimeSpan
         Dim time As SystemTime
@@ -122,20 +122,20 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub vol(ByVal n As String)
+    Private Sub vol(ByVal valueName As String)
         Dim regkey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\SetVolume", True)
         ' Names that match none of these leave the volume unchanged.
-        If regkey.GetValue(n) = "关闭 " Then
+        If regkey.GetValue(valueName) = "关闭 " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.OFF)
-        ElseIf regkey.GetValue(n) = "低  " Then
+        ElseIf regkey.GetValue(valueName) = "低  " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.LOW)
-        ElseIf regkey.GetValue(n) = "正常    " Then
+        ElseIf regkey.GetValue(valueName) = "正常    " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.NORMAL)
-        ElseIf regkey.GetValue(n) = "中等    " Then
+        ElseIf regkey.GetValue(valueName) = "中等    " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.MEDIUM)
-        ElseIf regkey.GetValue(n) = "高   " Then
+        ElseIf regkey.GetValue(valueName) = "高   " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.HIGH)
-        ElseIf regkey.GetValue(n) = "最高       " Then
+        ElseIf regkey.GetValue(valueName) = "最高       " Then
             Form1.waveOutSetVolume(IntPtr.Zero, Form1.Volumes.VERY_HIGH)
         End If
     End Sub
