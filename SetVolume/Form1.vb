@@ -163,8 +163,7 @@ Public Class Form1
         Else
             myregistry.SetValue("激活    ", 0)
             ' if autoswitch is deactivated, set the registry entry and delete the CeRunAppAtTime queue
-            Dim myappName = "\Program Files\SetVolume\ChangeVolume.exe"
-            CeRunAppAtTime(myappName, IntPtr.Zero)
+            CeRunAppAtTime("\Program Files\SetVolume\ChangeVolume.exe", IntPtr.Zero)
         End If
         myregistry.Close()
     End Sub
@@ -183,16 +182,14 @@ Public Class Form1
                 Dim seconds As TimeSpan 'time till first alarm
                 seconds = DateTimePicker1.Value.TimeOfDay - Now.TimeOfDay
                 Dim schedule = New SystemTime(DateTime.Now.Add(seconds))
-                Dim myappName = "\Program Files\SetVolume\ChangeVolume.exe"
-                CeRunAppAtTime(myappName, schedule)
+                CeRunAppAtTime("\Program Files\SetVolume\ChangeVolume.exe", schedule)
                 myregistry.SetValue("下一个 ", 1)
                 MsgBox("现在时间是:      " & vbCrLf & Now.ToShortTimeString & vbCrLf & "设置下一个配置至: 今日              " & vbCrLf & DateTime.Now.Add(seconds).ToString)
             ElseIf DateTime.Now.TimeOfDay < DateTimePicker2.Value.TimeOfDay Then 'now is before second alarm
                 Dim seconds As TimeSpan 'time till second alarm
                 seconds = DateTimePicker2.Value.TimeOfDay - Now.TimeOfDay
                 Dim schedule = New SystemTime(DateTime.Now.Add(seconds))
-                Dim myappName = "\Program Files\SetVolume\ChangeVolume.exe"
-                CeRunAppAtTime(myappName, schedule)
+                CeRunAppAtTime("\Program Files\SetVolume\ChangeVolume.exe", schedule)
                 myregistry.SetValue("下一个 ", 2)
                 MsgBox("现在时间是:      " & vbCrLf & Now.ToShortTimeString & vbCrLf & "设置下一个配置至: 今日              " & vbCrLf & DateTime.Now.Add(seconds).ToString)
             Else 'now is after both alarms
@@ -202,8 +199,7 @@ Public Class Form1
                 Dim seconds As TimeSpan 'time till first alarm
                 seconds = DateTimePicker1.Value.TimeOfDay - Now.TimeOfDay
                 Dim schedule = New SystemTime(DateTime.Now.AddDays(1).Add(seconds))
-                Dim myappName = "\Program Files\SetVolume\ChangeVolume.exe"
-                CeRunAppAtTime(myappName, schedule)
+                CeRunAppAtTime("\Program Files\SetVolume\ChangeVolume.exe", schedule)
                 myregistry.SetValue("下一个 ", 1)
                 MsgBox("现在时间是:      " & vbCrLf & Now.ToShortTimeString & vbCrLf & "设置下一个配置至: 明天                 " & vbCrLf & DateTime.Now.AddDays(1).Add(seconds).ToString)
             End If
@@ -212,24 +208,21 @@ Public Class Form1
                 Dim seconds As TimeSpan 'time till second alarm
                 seconds = DateTimePicker2.Value.TimeOfDay - Now.TimeOfDay
                 Dim schedule = New SystemTime(DateTime.Now.Add(seconds))
-                Dim myappName = "\Program Files\SetVolume\ChangeVolume.exe"
-                CeRunAppAtTime(myappName, schedule)
+                CeRunAppAtTime("\Program Files\SetVolume\ChangeVolume.exe", schedule)
                 myregistry.SetValue("下一个 ", 2)
                 MsgBox("现在时间是:      " & vbCrLf & Now.ToShortTimeString & vbCrLf & "设置下一个配置至: 今日              " & vbCrLf & DateTime.Now.Add(seconds).ToString)
             ElseIf DateTime.Now.TimeOfDay < DateTimePicker1.Value.TimeOfDay Then 'now is before first alarm
                 Dim seconds As TimeSpan 'time till first alarm
                 seconds = DateTimePicker1.Value.TimeOfDay - Now.TimeOfDay
                 Dim schedule = New SystemTime(DateTime.Now.Add(seconds))
-                Dim myappName = "\Program Files\SetVolume\ChangeVolume.exe"
-                CeRunAppAtTime(myappName, schedule)
+                CeRunAppAtTime("\Program Files\SetVolume\ChangeVolume.exe", schedule)
                 myregistry.SetValue("下一个 ", 1)
                 MsgBox("现在时间是:      " & vbCrLf & Now.ToShortTimeString & vbCrLf & "设置下一个配置至: 今日              " & vbCrLf & DateTime.Now.Add(seconds).ToString)
             Else 'now is after both first and second alarm
                 Dim seconds As TimeSpan 'time till second alarm
                 seconds = DateTimePicker2.Value.TimeOfDay - Now.TimeOfDay
                 Dim schedule = New SystemTime(DateTime.Now.AddDays(1).Add(seconds))
-                Dim myappName = "\Program Files\SetVolume\ChangeVolume.exe"
-                CeRunAppAtTime(myappName, schedule)
+                CeRunAppAtTime("\Program Files\SetVolume\ChangeVolume.exe", schedule)
                 myregistry.SetValue("下一个 ", 2)
                 MsgBox("现在时间是:      " & vbCrLf & Now.ToShortTimeString & vbCrLf & "设置下一个配置至: 明天                " & vbCrLf & DateTime.Now.AddDays(1).Add(seconds).ToString)
             End If
