@@ -3,7 +3,7 @@ Imports Microsoft.Win32
 
 Public Class Form1
 
-#Region "Volume"
+#Region "Structures"
 
     ''' <summary>
     ''' The field order and Short sizes must match the native SYSTEMTIME, because CeRunAppAtTime
@@ -34,15 +34,15 @@ Public Class Form1
 #End Region
 
 #Region "Enumerations"
+    ''' <summary>
+    ''' Each value repeats one 16-bit level in both halves, so the left (low word) and right
+    ''' (high word) channels match; the levels step by &amp;H3333, a fifth of &amp;HFFFF.
+    ''' </summary>
     Enum Volumes
         OFF = &H0
         LOW = &H33333333
         NORMAL = &H66666666
         MEDIUM = &H99999999
-        ''' <summary>
-        ''' Each value repeats one 16-bit level in both halves, so the left (low word) and right
-        ''' (high word) channels match; the levels step by &amp;H3333, a fifth of &amp;HFFFF.
-        ''' </summary>
         HIGH = &HCCCCCCCC
         VERY_HIGH = &HFFFFFFFF
     End Enum
